@@ -93,7 +93,7 @@ Partial Public Class EMR_ApacheIIReportPrint
             GenStr = GenStr & "<td bgcolor='#F5F5F5' class='style1'>Patient ID</td>"
 
             If Request("IpNo") Is Nothing = True Then
-                admissonlist = inPatientBll.GetPatientAdmissonsList(Request("IpNo"))
+                admissonlist = inPatientBll.GetPatientAdmissonsList(Request("Pt_No"))
                 If Not admissonlist Is Nothing Then
                     If admissonlist.Rows.Count > 0 Then
                         InPatientInfo = inPatientBll.GetInPatientInfo(admissonlist.Rows(0)("IP_NO").ToString)
@@ -138,7 +138,7 @@ Partial Public Class EMR_ApacheIIReportPrint
 
                     GenStr = GenStr + " <tr>"
                     GenStr = GenStr + "<td bgcolor='#F5F5F5' class='style1'>Address</td>"
-                    DistinctAdd = inPatientBll.GetInPatientInfo(Request.QueryString("IpNo").ToString)
+                    DistinctAdd = inPatientBll.GetInPatientInfo(InPatientInfo.Rows(0)("IP_NO").ToString)
 
 
                     fullAddress = ""

@@ -8,6 +8,7 @@ Imports System.Web.UI.HtmlControls
 Namespace ASP
 Public Class emr_apacheiireportprint_aspx
     Inherits Global.EMR_ApacheIIReportPrint
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
     Private Shared __stringResource As Object
