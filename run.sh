@@ -33,7 +33,7 @@ mkdir -p host/run
 fastcgi-mono-server4 /applications=/:"$PWD/src" /socket=tcp:127.0.0.1:9000 &
 nginx -p "$PWD/host/" -c nginx.conf -e stderr &
 for _ in $(seq 60); do
-    curl -s -o /dev/null http://127.0.0.1:8080/Login.aspx && break
+    curl -sf -o /dev/null http://127.0.0.1:8080/Login.aspx && break
     sleep 1
 done
 

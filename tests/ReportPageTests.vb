@@ -1,7 +1,3 @@
-Imports System.Net
-Imports System.Net.Http
-Imports System.Text.RegularExpressions
-
 ''' <summary>
 ''' The report page as served by run.sh (nginx and fastcgi-mono-server4 on 127.0.0.1:8080), on the
 ''' PostgreSQL database that src/Web.config names. Each test inserts its own rows; one class, so they run in turn.
