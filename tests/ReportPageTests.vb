@@ -5,6 +5,8 @@
 Public Class ReportPageTests
     Private Const Page As String = "http://127.0.0.1:8080/EMR/ApacheIIReportPrint.aspx"
     Private Shared ReadOnly SrcFolder As String = FindSrcFolder()
+    Private Shared ReadOnly ConnectionString As String =
+        XDocument.Load(IO.Path.Combine(SrcFolder, "Web.config"))...<connectionStrings>.<add>.@connectionString
     ' 40 years, 2 months and (today's day - 1) days old.
     Private Shared ReadOnly Dob As Date = New Date(Today.Year - 40, Today.Month, 1).AddMonths(-2)
 
@@ -17,8 +19,7 @@ Public Class ReportPageTests
     End Function
 
     Private Shared Sub Execute(ByVal sql As String, ByVal ParamArray values() As Object)
-        Dim config = XDocument.Load(IO.Path.Combine(SrcFolder, "Web.config"))
-        Using connection As New Npgsql.NpgsqlConnection(config...<connectionStrings>.<add>.@connectionString),
+        Using connection As New Npgsql.NpgsqlConnection(ConnectionString),
               command As New Npgsql.NpgsqlCommand(sql, connection)
             For i As Integer = 0 To values.Length - 1
                 command.Parameters.AddWithValue("p" & i, values(i))
@@ -50,8 +51,7 @@ Public Class ReportPageTests
         Return Text.Encoding.UTF8.GetString(response.Content.ReadAsByteArrayAsync().Result)
     End Function
 
-    Private Shared Function SignedIn() As HttpClient
-        Dim client As HttpClient = NewClient()
+    Private Shared Function SignIn(ByVal client As HttpClient) As HttpClient
         Assert.Contains("Signed in as nurse", GetText(client, "http://127.0.0.1:8080/Login.aspx?UserName=nurse"))
         Return client
     End Function
@@ -59,7 +59,7 @@ Public Class ReportPageTests
     <Fact>
     Public Sub Job1_ReportForOneAdmission()
         Dim ptNo As String = AddPatient()
-        Dim html As String = GetText(SignedIn(), Page & "?IpNo=" & ptNo & "-1&Pt_No=" & ptNo)
+        Dim html As String = GetText(SignIn(NewClient()), Page & "?IpNo=" & ptNo & "-1&Pt_No=" & ptNo)
 
         Assert.Contains("City Hospital</h1>", html)
         Assert.Contains("1 Main St, Town, State<br/>Phone : 555-1234, Email : info@example.org", html)
@@ -81,7 +81,7 @@ Public Class ReportPageTests
 
     <Fact>
     Public Sub Job1_PatientWithoutApacheRecord_HasNoScoreSection()
-        Dim html As String = GetText(SignedIn(), Page & "?Pt_No=NOSUCHPATIENT")
+        Dim html As String = GetText(SignIn(NewClient()), Page & "?Pt_No=NOSUCHPATIENT")
         Assert.Contains("<span id=""spTitle"">Print Preview</span>", html)
         Assert.DoesNotContain("Apache II Score", html)
         Assert.DoesNotContain("Predicted Death Rate", html)
@@ -90,7 +90,7 @@ Public Class ReportPageTests
     <Fact>
     Public Sub Job2_PatientNumberAlone_UsesLatestAdmission()
         Dim ptNo As String = AddPatient()
-        Dim html As String = GetText(SignedIn(), Page & "?Pt_No=" & ptNo)
+        Dim html As String = GetText(SignIn(NewClient()), Page & "?Pt_No=" & ptNo)
 
         Assert.Contains("<strong>" & ptNo & "</strong>", html)
         Assert.Contains("<strong>20/11/2026 08:30:07 AM</strong>", html)
@@ -108,8 +108,7 @@ Public Class ReportPageTests
         Assert.Equal("/Login.aspx", response.Headers.Location.OriginalString)
         Assert.DoesNotContain(ptNo, response.Content.ReadAsStringAsync().Result)
 
-        Assert.Contains("Signed in as nurse", GetText(client, "http://127.0.0.1:8080/Login.aspx?UserName=nurse"))
-        Assert.Contains("<strong>ICU-7</strong>", GetText(client, Page & "?Pt_No=" & ptNo))
+        Assert.Contains("<strong>ICU-7</strong>", GetText(SignIn(client), Page & "?Pt_No=" & ptNo))
     End Sub
 
     <Fact>
@@ -119,7 +118,7 @@ Public Class ReportPageTests
         Dim logFile As String = IO.Path.Combine(SrcFolder, "App_Data", "Error.log")
         Dim before As Long = If(IO.File.Exists(logFile), New IO.FileInfo(logFile).Length, 0)
 
-        Dim html As String = GetText(SignedIn(), Page & "?IpNo=" & ptNo & "-1&Pt_No=" & ptNo)
+        Dim html As String = GetText(SignIn(NewClient()), Page & "?IpNo=" & ptNo & "-1&Pt_No=" & ptNo)
         Assert.Matches("Predicted Death Rate:</td>\s*<td style='text-align:right'>25.46%</td>", html)
         Dim entry As String = IO.File.ReadAllText(logFile).Substring(CInt(before))
         Assert.Matches("^\d{4}-\d\d-\d\d \d\d:\d\d:\d\d Method : LoadInPatientInfo , Exception: ", entry)
@@ -129,7 +128,7 @@ Public Class ReportPageTests
     <Fact>
     Public Sub Job5_PrintAndCloseButtons_GetPopupValueJsEncoded()
         Dim ptNo As String = AddPatient()
-        Dim html As String = GetText(SignedIn(), Page & "?IpNo=" & ptNo & "-1&Pt_No=" & ptNo & "&Popup=" & Uri.EscapeDataString("a'b</script>"))
+        Dim html As String = GetText(SignIn(NewClient()), Page & "?IpNo=" & ptNo & "-1&Pt_No=" & ptNo & "&Popup=" & Uri.EscapeDataString("a'b</script>"))
         Assert.Contains("var popup = 'a\u0027b\u003c/script\u003e';", html)
         Assert.Matches("<span id=""spTitle"">Print Preview</span>\s*<input type=""button"" id=""btnPrint"" value=""Print"" onclick=""PrintReport\(\);"" />" &
                        "\s*<input type=""button"" id=""btnClose"" value=""Close"" onclick=""CloseReport\(\);"" />", html)
