@@ -121,7 +121,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                     GenStr = GenStr & "<tr>"
                     GenStr = GenStr + "<td width='10%' bgcolor='#F5F5F5'>Patient Name</td>"
                     If Not IsDBNull(InPatientInfo.Rows(0)("PatientName")) Then
-                        GenStr = GenStr & "<td width='37%'><strong>" & StrConv(InPatientInfo.Rows(0)("PatientName").ToString, vbProperCase) & "</strong></td>"
+                        GenStr = GenStr & "<td width='37%'><strong>" & HttpUtility.HtmlEncode(StrConv(InPatientInfo.Rows(0)("PatientName").ToString, vbProperCase)) & "</strong></td>"
                     Else
                         GenStr = GenStr + "<td width='37%'><strong></strong></td>"
                     End If
@@ -144,7 +144,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                     fullAddress = ""
                     If DistinctAdd.Rows.Count > 0 Then
                         If Not IsDBNull(DistinctAdd.Rows(0)("address1")) Then
-                            GenStr = GenStr + " <td><strong>" & DistinctAdd.Rows(0)("address1") & "</strong></td>"
+                            GenStr = GenStr + " <td><strong>" & HttpUtility.HtmlEncode(DistinctAdd.Rows(0)("address1").ToString) & "</strong></td>"
 
                         Else
                             GenStr = GenStr + " <td><strong></strong></td>"
@@ -156,7 +156,7 @@ Partial Public Class EMR_ApacheIIReportPrint
 
                     GenStr = GenStr + "<td bgcolor='#F5F5F5'>Admit Date</td>"
                     If Not IsDBNull(InPatientInfo.Rows(0)("AdmitDate")) Then
-                        GenStr = GenStr + "<td><strong>" & GenFn.GetDateString(InPatientInfo.Rows(0)("AdmitDate"), "dd/MM/yyyy hh:m:ss tt") & "</strong></td>"
+                        GenStr = GenStr + "<td><strong>" & GenFn.GetDateString(InPatientInfo.Rows(0)("AdmitDate"), "dd/MM/yyyy hh:mm:ss tt") & "</strong></td>"
                     Else
                         GenStr = GenStr + "<td><strong></strong></td>"
 
@@ -168,11 +168,11 @@ Partial Public Class EMR_ApacheIIReportPrint
                     GenStr = GenStr + "<td bgcolor='#F5F5F5' class='style1'></td>"
                     If DistinctAdd.Rows.Count > 0 Then
                         If Not IsDBNull(DistinctAdd.Rows(0)("address2")) Then
-                            GenStr = GenStr + "<td><strong>" & DistinctAdd.Rows(0)("address2") & " "
+                            GenStr = GenStr + "<td><strong>" & HttpUtility.HtmlEncode(DistinctAdd.Rows(0)("address2").ToString) & " "
 
 
                             If Not IsDBNull(DistinctAdd.Rows(0)("address3")) Then
-                                GenStr = GenStr + "," & IIf(DistinctAdd.Rows(0)("address3") = "", "", DistinctAdd.Rows(0)("address3")) & " </strong></td>"
+                                GenStr = GenStr + "," & HttpUtility.HtmlEncode(IIf(DistinctAdd.Rows(0)("address3") = "", "", DistinctAdd.Rows(0)("address3")).ToString) & " </strong></td>"
                             Else
                                 GenStr = GenStr + "</strong></td>"
                             End If
@@ -220,14 +220,14 @@ Partial Public Class EMR_ApacheIIReportPrint
             stbApachi.AppendLine("<th>Sl#</th>")
             stbApachi.AppendLine("<th>Parameter</th>")
             stbApachi.AppendLine("<th>Score</th>")
-            stbApachi.AppendLine("<tr>")
+            stbApachi.AppendLine("</tr>")
             Dim i As Integer = 1
             If Not IsDBNull(dtApacheScore.Rows(0)("Temprature")) Then
                 stbApachi.AppendLine("<tr>")
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td>Temprature-Rectal ℃</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("Temprature") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("Mean")) Then
@@ -235,7 +235,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td>Mean Arterial Pressure(mmHg)</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("Mean") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("HeartRate")) Then
@@ -243,7 +243,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td>Heart Rate - Ventricular[min-1]</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("HeartRate") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("RespitoryRate")) Then
@@ -251,7 +251,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> Respiratory Rate</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("RespitoryRate") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("Fio2")) Then
@@ -259,7 +259,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> If FIO2>=0.5;(A-a)O2(mmHg.....kPa)</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("Fio2") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("Fio2PaO2")) Then
@@ -267,7 +267,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> If FIO2<0.5;(A-a)O2(mmHg)</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("Fio2PaO2") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("Abgs")) Then
@@ -277,7 +277,7 @@ Partial Public Class EMR_ApacheIIReportPrint
 
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("Abgs") & "</td>")
 
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("ArtrtialPh")) Then
@@ -286,7 +286,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td> Arterial pH</td>")
 
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("ArtrtialPh") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("SerumSodium")) Then
@@ -294,7 +294,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> Serum Sodium[mmol/L]</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("SerumSodium") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("SerumPottasium")) Then
@@ -302,7 +302,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> Serum Potassium[mmol/L]</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("SerumPottasium") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("Haematocrit")) Then
@@ -310,7 +310,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> Haematocrit(Ht%)</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("Haematocrit") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("SerumCreatWith")) Then
@@ -318,7 +318,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> Serum Creatinine(With Acute Renal Failure) [mg/dL.....micromol/L]</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("SerumCreatWith") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("SerumCreateWithout")) Then
@@ -326,7 +326,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> Serum Creatinine(Without Acute Renal Failure) [mg/dL.....micromol/L]</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("SerumCreateWithout") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("Wbc")) Then
@@ -334,7 +334,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> W.B.C(x10<sup>3</sup>/mm<sup>3</sup>)</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("Wbc") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("Glasgow")) Then
@@ -342,7 +342,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> Glasgow Coma Score</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("Glasgow") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("Age")) Then
@@ -350,7 +350,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> Age</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("Age") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("ChronicOrgan")) Then
@@ -358,7 +358,7 @@ Partial Public Class EMR_ApacheIIReportPrint
                 stbApachi.AppendLine("<td>" & i & "</td>")
                 stbApachi.AppendLine("<td> Chronic Organ Insufficiency(immuno-compromised)</td>")
                 stbApachi.AppendLine("<td>" & dtApacheScore.Rows(0)("ChronicOrgan") & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
                 i += 1
             End If
             stbApachi.AppendLine("</table>")
@@ -370,18 +370,18 @@ Partial Public Class EMR_ApacheIIReportPrint
             stbApachi.AppendLine("<tr>")
             stbApachi.AppendLine("<th>Parameter</th>")
             stbApachi.AppendLine("<th style='text-align:right'>Score</th>")
-            stbApachi.AppendLine("<tr>")
+            stbApachi.AppendLine("</tr>")
             If Not IsDBNull(dtApacheScore.Rows(0)("ApacheScore")) Then
                 stbApachi.AppendLine("<tr>")
                 stbApachi.AppendLine("<td> Calculated Apache Scoreing:</td>")
                 stbApachi.AppendLine("<td style='text-align:right'>" & Math.Round(Convert.ToDouble(dtApacheScore.Rows(0)("ApacheScore")), 0) & "</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
             End If
             If Not IsDBNull(dtApacheScore.Rows(0)("DeathRate")) Then
                 stbApachi.AppendLine("<tr>")
                 stbApachi.AppendLine("<td> Predicted Death Rate:</td>")
                 stbApachi.AppendLine("<td style='text-align:right'>" & Math.Round(Convert.ToDouble(dtApacheScore.Rows(0)("DeathRate")), 2) & "%</td>")
-                stbApachi.AppendLine("<tr>")
+                stbApachi.AppendLine("</tr>")
             End If
             stbApachi.AppendLine("</table>")
             stbApachi.AppendLine("</div>")

@@ -33,7 +33,7 @@ Public Class ReportPageTests
     Private Shared Function AddPatient() As String
         Dim ptNo As String = "PT" & Guid.NewGuid().ToString("N").Substring(0, 12)
         Execute("DELETE FROM Hospital; INSERT INTO Hospital VALUES ('City Hospital', '1 Main St', NULL, 'Town', 'State', '555-1234', 'info@example.org');" &
-                "INSERT INTO Patient VALUES (@p0, 'JOHN SMITH', 'M', @p1, '12 Elm Road', 'Block B', 'North');" &
+                "INSERT INTO Patient VALUES (@p0, 'JOHN SMITH', 'M', @p1, '12 Elm Road <rear>', 'Block B', 'North & East');" &
                 "INSERT INTO Admission VALUES (@p0 || '-1', @p0, '2026-01-02 10:05:00', 'B-1'), (@p0 || '-2', @p0, '2026-11-20 08:30:07', 'ICU-7');" &
                 "INSERT INTO ApacheII (Pt_No, RecordedAt, Mean, ApacheScore, DeathRate) VALUES (@p0, '2026-01-02', 4, 9, 9);" &
                 "INSERT INTO ApacheII (Pt_No, RecordedAt, Temprature, HeartRate, Glasgow, ApacheScore, DeathRate) VALUES (@p0, '2026-01-03', 1, 2, 3, 17.6, 25.456)",
@@ -67,9 +67,9 @@ Public Class ReportPageTests
         Assert.Contains("<strong> M/40 Years, 2 Months, " & (Today.Day - 1) & " Days</strong>", html)
         Assert.Contains("<strong>John Smith</strong>", html)
         Assert.Contains("<strong>" & Dob.ToString("dd/MM/yyyy") & "</strong>", html)
-        Assert.Contains("<strong>12 Elm Road</strong>", html)
-        Assert.Contains("<strong>02/01/2026 10:5:00 AM</strong>", html)
-        Assert.Contains("<strong>Block B ,North </strong>", html)
+        Assert.Contains("<strong>12 Elm Road &lt;rear&gt;</strong>", html)
+        Assert.Contains("<strong>02/01/2026 10:05:00 AM</strong>", html)
+        Assert.Contains("<strong>Block B ,North &amp; East </strong>", html)
         Assert.Contains("<strong>B-1</strong>", html)
         ' The latest record only, its recorded parameters numbered in turn.
         Dim rows = Regex.Matches(html, "<td>(\d+)</td>\s*<td>\s*([^<]+)</td>\s*<td>(\d+)</td>").Cast(Of Match)
@@ -95,7 +95,7 @@ Public Class ReportPageTests
         Assert.Contains("<strong>" & ptNo & "</strong>", html)
         Assert.Contains("<strong>20/11/2026 08:30:07 AM</strong>", html)
         Assert.Contains("<strong>ICU-7</strong>", html)
-        Assert.Contains("<strong>12 Elm Road</strong>", html)
+        Assert.Contains("<strong>12 Elm Road &lt;rear&gt;</strong>", html)
         Assert.DoesNotContain("B-1", html)
     End Sub
 
