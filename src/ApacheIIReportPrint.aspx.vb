@@ -15,8 +15,6 @@ Partial Public Class EMR_ApacheIIReportPrint
             Dim GenStr As String = ""
             Dim GenFn As New GenFunction()
             Dim DistinctAdd As New DataTable()
-            Dim fullAddress As String = ""
-            Dim DtLab As New DataTable()
 
             Dim hosName As String = ""
             Dim HosAddress As String = ""
@@ -141,7 +139,6 @@ Partial Public Class EMR_ApacheIIReportPrint
                     DistinctAdd = inPatientBll.GetInPatientInfo(InPatientInfo.Rows(0)("IP_NO").ToString)
 
 
-                    fullAddress = ""
                     If DistinctAdd.Rows.Count > 0 Then
                         If Not IsDBNull(DistinctAdd.Rows(0)("address1")) Then
                             GenStr = GenStr + " <td><strong>" & HttpUtility.HtmlEncode(DistinctAdd.Rows(0)("address1").ToString) & "</strong></td>"
@@ -205,13 +202,12 @@ Partial Public Class EMR_ApacheIIReportPrint
         End Try
     End Sub
     Private Sub LoadApacheIIScore()
-        Dim modelobjMainBLL As New ApacheIIBLL
-        Dim modelobjMainDTO As New ApacheIIDto
+        Dim apacheScoreBll As New ApacheIIBLL
+        Dim apacheScoreDto As New ApacheIIDto
         Dim dtApacheScore As DataTable
         Dim stbApachi As New Text.StringBuilder
-        modelobjMainDTO.PtNo = Request.QueryString("Pt_No")
-        dtApacheScore = New DataTable
-        dtApacheScore = modelobjMainBLL.GetPatientApacheScore(modelobjMainDTO)
+        apacheScoreDto.PtNo = Request.QueryString("Pt_No")
+        dtApacheScore = apacheScoreBll.GetPatientApacheScore(apacheScoreDto)
         If dtApacheScore.Rows.Count > 0 Then
             stbApachi.AppendLine("<div class='LGBorder LGShadow' style='width:100%;;margin-top:15px'>")
             stbApachi.AppendLine("<div class='divScoreCardLabel'>Acute Physiological And Chronic Health Evaluation Result</div>")
