@@ -57,7 +57,7 @@ Public Class ReportPageTests
     End Function
 
     <Fact>
-    Public Sub Job1_ReportForOneAdmission()
+    Public Sub ReportForOneAdmission()
         Dim ptNo As String = AddPatient()
         Dim html As String = GetText(SignIn(NewClient()), Page & "?IpNo=" & ptNo & "-1&Pt_No=" & ptNo)
 
@@ -80,7 +80,7 @@ Public Class ReportPageTests
     End Sub
 
     <Fact>
-    Public Sub Job1_PatientWithoutApacheRecord_HasNoScoreSection()
+    Public Sub PatientWithoutApacheRecord_HasNoScoreSection()
         Dim html As String = GetText(SignIn(NewClient()), Page & "?Pt_No=NOSUCHPATIENT")
         Assert.Contains("<span id=""spTitle"">Print Preview</span>", html)
         Assert.DoesNotContain("Apache II Score", html)
@@ -88,7 +88,7 @@ Public Class ReportPageTests
     End Sub
 
     <Fact>
-    Public Sub Job2_PatientNumberAlone_UsesLatestAdmission()
+    Public Sub PatientNumberAlone_UsesLatestAdmission()
         Dim ptNo As String = AddPatient()
         Dim html As String = GetText(SignIn(NewClient()), Page & "?Pt_No=" & ptNo)
 
@@ -100,7 +100,7 @@ Public Class ReportPageTests
     End Sub
 
     <Fact>
-    Public Sub Job3_WithoutSession_RedirectsToLogin_ThenReportOpens()
+    Public Sub WithoutSession_RedirectsToLogin_ThenReportOpens()
         Dim ptNo As String = AddPatient()
         Dim client As HttpClient = NewClient()
         Dim response As HttpResponseMessage = client.GetAsync(Page & "?Pt_No=" & ptNo).Result
@@ -112,7 +112,7 @@ Public Class ReportPageTests
     End Sub
 
     <Fact>
-    Public Sub Job4_FailureInHeader_IsLogged_AndScoreStillRenders()
+    Public Sub FailureInHeader_IsLogged_AndScoreStillRenders()
         Dim ptNo As String = AddPatient()
         Execute("DELETE FROM Hospital")
         Dim logFile As String = IO.Path.Combine(SrcFolder, "App_Data", "Error.log")
@@ -126,7 +126,7 @@ Public Class ReportPageTests
     End Sub
 
     <Fact>
-    Public Sub Job5_PrintAndCloseButtons_GetPopupValueJsEncoded()
+    Public Sub PrintAndCloseButtons_GetPopupValueJsEncoded()
         Dim ptNo As String = AddPatient()
         Dim html As String = GetText(SignIn(NewClient()), Page & "?IpNo=" & ptNo & "-1&Pt_No=" & ptNo & "&Popup=" & Uri.EscapeDataString("a'b</script>"))
         Assert.Contains("var popup = 'a\u0027b\u003c/script\u003e';", html)
